@@ -89,8 +89,8 @@ Public Class Form1
 
         'Start Connect
         If FnConnect(cmbProgID.Text, txtServerName.Text) = False Then Exit Sub
-        If FnAddGroup() = False Then Exit Sub
-        If FnAddItem() = False Then Exit Sub
+        If FnAddGroup() = False Then Call FnDisconnect() : Exit Sub
+        If FnAddItem() = False Then Call FnDisconnect() : Exit Sub
 
         Select Case CmbType.SelectedIndex
             Case 0
@@ -129,6 +129,7 @@ Public Class Form1
             Call SbDrawData(mcItemCount, mvCHandles, vItemValues, vQualities, vTimeStamps)
 
         Catch ex As Exception
+            timSyncRead.Enabled = False
             MessageBox.Show("SyncRead failed", "Exclamation", MessageBoxButtons.OK, MessageBoxIcon.Warning)
         Finally
 
@@ -150,6 +151,7 @@ Public Class Form1
                 )
 
         Catch ex As Exception
+            timAsyncRead.Enabled = False
             MessageBox.Show("ASyncRead failed", "Exclamation", MessageBoxButtons.OK, MessageBoxIcon.Warning)
         Finally
 

@@ -102,12 +102,22 @@ Public Class Form1Tests
         AssertConnected(vForm, False)
     End Sub
 
+    ' The server drops the form's connection, as when it shuts down, so every read from then on
+    ' fails: the form warns once and stops reading.
+    Private Sub AssertOneWarningWhenTheServerDrops(ByVal vForm As Form1, ByVal vWarning As String)
+        Dim vServer As OPCAutomation.OPCServer = GetType(Form1).GetField("mvServer", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(vForm)
+        vServer.Disconnect()
+        Pump()
+        Assert.Equal({vWarning}, mvMessages)
+    End Sub
+
     <Fact>
     Public Sub SyncReadShowsTheFourTags()
         Dim vForm As Form1 = Connect("SyncRead")
         AssertConnected(vForm, True)
         PumpUntilRead(vForm)
         Assert.Empty(mvMessages)
+        AssertOneWarningWhenTheServerDrops(vForm, "SyncRead failed")
     End Sub
 
     <Fact>
@@ -115,6 +125,7 @@ Public Class Form1Tests
         Dim vForm As Form1 = Connect("AsyncRead", "RW.SERVER64.6")
         PumpUntilRead(vForm)
         Assert.Empty(mvMessages)
+        AssertOneWarningWhenTheServerDrops(vForm, "ASyncRead failed")
     End Sub
 
     <Fact>

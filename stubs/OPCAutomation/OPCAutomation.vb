@@ -100,11 +100,13 @@ Public Class OPCGroup
 
     Public Sub SyncRead(ByVal Source As OPCDataSource, ByVal NumItems As Integer, ByVal ServerHandles As Array, ByRef ItemValues As Array, ByRef Errors As Array, ByRef Qualities As Array, ByRef TimeStamps As Array)
         Dim vClientHandles As Array = Nothing
+        If mvReleased Then Throw New InvalidOperationException("The group has been removed")
         Errors = NoErrors(NumItems)
         Pack(OPCItems.Find(NumItems, ServerHandles), vClientHandles, ItemValues, Qualities, TimeStamps)
     End Sub
 
     Public Sub AsyncRead(ByVal NumItems As Integer, ByVal ServerHandles As Array, ByRef Errors As Array, ByVal TransactionID As Integer, ByRef CancelID As Integer)
+        If mvReleased Then Throw New InvalidOperationException("The group has been removed")
         Dim vItems As OPCItem() = OPCItems.Find(NumItems, ServerHandles)
         Errors = NoErrors(NumItems)
         mvCancelId = mvCancelId + 1
