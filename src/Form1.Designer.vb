@@ -33,11 +33,11 @@ Partial Class Form1
         Me.txtValue4 = New System.Windows.Forms.TextBox()
         Me.txtValue3 = New System.Windows.Forms.TextBox()
         Me.txtValue2 = New System.Windows.Forms.TextBox()
-        Me.lblValue1 = New System.Windows.Forms.TextBox()
+        Me.txtValue1 = New System.Windows.Forms.TextBox()
         Me.Label6 = New System.Windows.Forms.Label()
         Me.Label5 = New System.Windows.Forms.Label()
         Me.Label4 = New System.Windows.Forms.Label()
-        Me.txtItemName = New System.Windows.Forms.Label()
+        Me.lblItemName = New System.Windows.Forms.Label()
         Me.txtQuality1 = New System.Windows.Forms.TextBox()
         Me.txtQuality2 = New System.Windows.Forms.TextBox()
         Me.txtQuality3 = New System.Windows.Forms.TextBox()
@@ -152,14 +152,14 @@ Partial Class Form1
         Me.txtValue2.Size = New System.Drawing.Size(71, 19)
         Me.txtValue2.TabIndex = 26
         '
-        'lblValue1
+        'txtValue1
         '
-        Me.lblValue1.Enabled = False
-        Me.lblValue1.Location = New System.Drawing.Point(89, 149)
-        Me.lblValue1.Name = "lblValue1"
-        Me.lblValue1.ReadOnly = True
-        Me.lblValue1.Size = New System.Drawing.Size(71, 19)
-        Me.lblValue1.TabIndex = 24
+        Me.txtValue1.Enabled = False
+        Me.txtValue1.Location = New System.Drawing.Point(89, 149)
+        Me.txtValue1.Name = "txtValue1"
+        Me.txtValue1.ReadOnly = True
+        Me.txtValue1.Size = New System.Drawing.Size(71, 19)
+        Me.txtValue1.TabIndex = 24
         '
         'Label6
         '
@@ -191,15 +191,15 @@ Partial Class Form1
         Me.Label4.Text = "U01.F01.T02"
         Me.Label4.TextAlign = System.Drawing.ContentAlignment.MiddleRight
         '
-        'txtItemName
+        'lblItemName
         '
-        Me.txtItemName.AutoSize = True
-        Me.txtItemName.Location = New System.Drawing.Point(92, 131)
-        Me.txtItemName.Name = "txtItemName"
-        Me.txtItemName.Size = New System.Drawing.Size(67, 12)
-        Me.txtItemName.TabIndex = 23
-        Me.txtItemName.Text = "U01.F01.T01"
-        Me.txtItemName.TextAlign = System.Drawing.ContentAlignment.MiddleRight
+        Me.lblItemName.AutoSize = True
+        Me.lblItemName.Location = New System.Drawing.Point(92, 131)
+        Me.lblItemName.Name = "lblItemName"
+        Me.lblItemName.Size = New System.Drawing.Size(67, 12)
+        Me.lblItemName.TabIndex = 23
+        Me.lblItemName.Text = "U01.F01.T01"
+        Me.lblItemName.TextAlign = System.Drawing.ContentAlignment.MiddleRight
         '
         'txtQuality1
         '
@@ -432,11 +432,11 @@ Partial Class Form1
         Me.Controls.Add(Me.txtValue4)
         Me.Controls.Add(Me.txtValue3)
         Me.Controls.Add(Me.txtValue2)
-        Me.Controls.Add(Me.lblValue1)
+        Me.Controls.Add(Me.txtValue1)
         Me.Controls.Add(Me.Label6)
         Me.Controls.Add(Me.Label5)
         Me.Controls.Add(Me.Label4)
-        Me.Controls.Add(Me.txtItemName)
+        Me.Controls.Add(Me.lblItemName)
         Me.Controls.Add(Me.Label7)
         Me.Controls.Add(Me.txtServerName)
         Me.Controls.Add(Me.cmbProgID)
@@ -462,11 +462,11 @@ Partial Class Form1
     Friend WithEvents txtValue4 As System.Windows.Forms.TextBox
     Friend WithEvents txtValue3 As System.Windows.Forms.TextBox
     Friend WithEvents txtValue2 As System.Windows.Forms.TextBox
-    Friend WithEvents lblValue1 As System.Windows.Forms.TextBox
+    Friend WithEvents txtValue1 As System.Windows.Forms.TextBox
     Friend WithEvents Label6 As System.Windows.Forms.Label
     Friend WithEvents Label5 As System.Windows.Forms.Label
     Friend WithEvents Label4 As System.Windows.Forms.Label
-    Friend WithEvents txtItemName As System.Windows.Forms.Label
+    Friend WithEvents lblItemName As System.Windows.Forms.Label
     Friend WithEvents txtQuality1 As System.Windows.Forms.TextBox
     Friend WithEvents txtQuality2 As System.Windows.Forms.TextBox
     Friend WithEvents txtQuality3 As System.Windows.Forms.TextBox

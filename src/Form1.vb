@@ -40,8 +40,7 @@ Public Class Form1
         Me.cmbProgID.Items.Add(mvProgID(0))
         Me.cmbProgID.Items.Add(mvProgID(1))
         CmbType.SelectedIndex = 0
-        ' lblValue1 is a TextBox despite its name and fills column 1.
-        txtValue(0) = lblValue1
+        txtValue(0) = txtValue1
         txtValue(1) = txtValue2
         txtValue(2) = txtValue3
         txtValue(3) = txtValue4

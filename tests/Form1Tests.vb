@@ -54,7 +54,7 @@ Public Class Form1Tests
     End Sub
 
     Private Shared Function Box(ByVal vForm As Form1, ByVal vRow As String, ByVal vColumn As Integer) As Control
-        Return vForm.Controls(If(vRow = "txtValue" And vColumn = 1, "lblValue1", vRow & vColumn))
+        Return vForm.Controls(vRow & vColumn)
     End Function
 
     Private Shared Function TagBoxes(ByVal vForm As Form1) As IEnumerable(Of Control)
