@@ -177,14 +177,14 @@ Public Class Form1
         Dim vInputCount As Integer
         vInputCount = FnGetInputData(vServerHandles, vItemValues)
         If vInputCount > 0 Then
-            Dim Err As Array = Nothing
+            Dim vErrors As Array = Nothing
             ' Each write gets a new transaction id, kept separate from the read counter.
             mvWriteTxId = mvWriteTxId + 1
             mvGroup.AsyncWrite(
                 vInputCount,
                 vServerHandles,
                 vItemValues,
-                Err,
+                vErrors,
                 mvWriteTxId,
                 mvWriteCancelId
                 )
@@ -286,7 +286,7 @@ Public Class Form1
         Finally
         End Try
     End Function
-    Private Sub SbDrawData(ByVal vNumItems As Integer, ByVal vClientHandles As System.Array, ByVal vItemValues As System.Array, ByVal vQualities As System.Array, ByVal vTimeStampsas As System.Array)
+    Private Sub SbDrawData(ByVal vNumItems As Integer, ByVal vClientHandles As System.Array, ByVal vItemValues As System.Array, ByVal vQualities As System.Array, ByVal vTimeStamps As System.Array)
 
         Dim vClientHandle As Object
         Dim i As Integer
@@ -300,7 +300,7 @@ Public Class Form1
             txtQuality(vClientHandle - 1).Text = Hex(vQualities(i))
             ' ToLocalTime treats a time with unspecified kind as UTC, so the server time shows in
             ' local time.
-            txtTimestamp(vClientHandle - 1).Text = CDate(vTimeStampsas(i)).ToLocalTime.ToString("HH:mm:ss")
+            txtTimestamp(vClientHandle - 1).Text = CDate(vTimeStamps(i)).ToLocalTime.ToString("HH:mm:ss")
         Next i
     End Sub
     Private Function FnGetInputData(ByVal vServerHandles As System.Array, ByVal vItemValues As System.Array) As Integer
