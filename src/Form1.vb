@@ -16,10 +16,10 @@ Public Class Form1
     Private WithEvents mvGroup As OPCGroup
     Private mvItems As OPCItems
     ''' <summary>
-    ''' Upper bound 4 gives indexes 0 to 4; only 1 to 4 hold client handles, matching the 1-based
-    ''' item names.
+    ''' Upper bound mcItemCount gives indexes 0 to 4; only 1 to 4 hold client handles, matching the
+    ''' 1-based item names.
     ''' </summary>
-    Private mvCHandles(4) As Integer
+    Private mvCHandles(mcItemCount) As Integer
     ''' <summary>
     ''' Filled by AddItems with one server handle per tag at indexes 1 to 4; Nothing means no items
     ''' were added, which FnDisconnect checks before removing them.
@@ -124,7 +124,7 @@ Public Class Form1
             Dim vTimeStamps As Array = Nothing
 
             ' OPCDevice reads from the device rather than the group's cache on every tick.
-            mvGroup.SyncRead(OPCAutomation.OPCDataSource.OPCDevice, Me.mcItemCount, mvSHandles, vItemValues, vErrors, vQualities, vTimeStamps)
+            mvGroup.SyncRead(OPCAutomation.OPCDataSource.OPCDevice, mcItemCount, mvSHandles, vItemValues, vErrors, vQualities, vTimeStamps)
             Call SbDrawData(mcItemCount, mvCHandles, vItemValues, vQualities, vTimeStamps)
 
         Catch ex As Exception
@@ -142,7 +142,7 @@ Public Class Form1
             mvReadTxId = mvReadTxId + 1
 
             mvGroup.AsyncRead(
-                Me.mcItemCount,
+                mcItemCount,
                 mvSHandles,
                 vErrors,
                 mvReadTxId,
@@ -158,10 +158,10 @@ Public Class Form1
 
     End Sub
     Private Sub btnSyncWrite_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnSyncWrite.Click
-        ' Upper bound 4 leaves slot 0 unused so the packed data starts at index 1 as the call
-        ' expects.
-        Dim vServerHandles(4) As Integer
-        Dim vItemValues(4) As Object
+        ' Upper bound mcItemCount leaves slot 0 unused so the packed data starts at index 1 as the
+        ' call expects.
+        Dim vServerHandles(mcItemCount) As Integer
+        Dim vItemValues(mcItemCount) As Object
         Dim vInputCount As Integer
         vInputCount = FnGetInputData(vServerHandles, vItemValues)
         ' With every write box blank nothing is sent to the server.
@@ -172,8 +172,8 @@ Public Class Form1
     End Sub
 
     Private Sub BtnASyncWrite_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles BtnASyncWrite.Click
-        Dim vServerHandles(4) As Integer
-        Dim vItemValues(4) As Object
+        Dim vServerHandles(mcItemCount) As Integer
+        Dim vItemValues(mcItemCount) As Object
         Dim vInputCount As Integer
         vInputCount = FnGetInputData(vServerHandles, vItemValues)
         If vInputCount > 0 Then
@@ -278,7 +278,7 @@ Public Class Form1
         Try
             mvItems = mvGroup.OPCItems
             vErrors = Nothing
-            mvItems.AddItems(Me.mcItemCount, mvItemName, mvCHandles, mvSHandles, vErrors)
+            mvItems.AddItems(mcItemCount, mvItemName, mvCHandles, mvSHandles, vErrors)
             Return True
         Catch ex As Exception
             MessageBox.Show("AddItem failed", "Exclamation", MessageBoxButtons.OK, MessageBoxIcon.Warning)
@@ -308,7 +308,7 @@ Public Class Form1
         Dim i As Integer
 
         vInputCount = 0
-        For i = 1 To Me.mcItemCount
+        For i = 1 To mcItemCount
             If String.IsNullOrWhiteSpace(txtWrite(i - 1).Text) = False Then
 
                 ' Matches are packed from index 1 with no gaps; if only boxes 2 and 4 hold text,
@@ -331,7 +331,7 @@ Public Class Form1
         txtUpdateRate.Enabled = Not vEnabledFlag
         CmbType.Enabled = Not vEnabledFlag
 
-        For i = 0 To Me.mcItemCount - 1
+        For i = 0 To mcItemCount - 1
             txtValue(i).Enabled = vEnabledFlag
             txtQuality(i).Enabled = vEnabledFlag
             txtTimestamp(i).Enabled = vEnabledFlag
